@@ -11,7 +11,7 @@ Imports TALMEBEX.SignatureCaptureController
 Imports TALMEBEX.SignatureCaptureController.Interface.BusinessEntities
 Imports TALMEBEX.SignaturePadPromptController.Interface.Services
 
-Module Program
+Public Module Program
 
     <STAThread()>
     Function Main(args As String()) As Integer
@@ -25,16 +25,8 @@ Module Program
         End Using
 
         Application.EnableVisualStyles()
-        Dim workItem As New WorkItem
-        Dim backEndServices As New BackEndServices
-        workItem.Services.Add(Of ICodeService)(backEndServices)
-        workItem.Services.Add(Of IErrorMessageService)(backEndServices)
-        workItem.Services.Add(Of ISignaturePadPromptService)(backEndServices)
         Dim workspace As New WindowWorkspace
-        workItem.Workspaces.Add("ModalWindows", workspace)
-
-        Dim view As SignatureCaptureView = workItem.BuildNew(Of SignatureCaptureView)()
-        view.SignatureRequest = request
+        Dim view As SignatureCaptureView = BuildView(request, workspace)
         workspace.Show(view)
 
         If view.SignatureResponse Is Nothing Then
@@ -45,6 +37,23 @@ Module Program
             Console.WriteLine()
         End If
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' Does the host's part: a WorkItem with the back-end services and the workspace as
+    ''' "ModalWindows", and the popup built through Composite UI for the request.
+    ''' </summary>
+    Public Function BuildView(request As SignatureRequest, workspace As WindowWorkspace) As SignatureCaptureView
+        Dim workItem As New WorkItem
+        Dim backEndServices As New BackEndServices
+        workItem.Services.Add(Of ICodeService)(backEndServices)
+        workItem.Services.Add(Of IErrorMessageService)(backEndServices)
+        workItem.Services.Add(Of ISignaturePadPromptService)(backEndServices)
+        workItem.Workspaces.Add("ModalWindows", workspace)
+
+        Dim view As SignatureCaptureView = workItem.BuildNew(Of SignatureCaptureView)()
+        view.SignatureRequest = request
+        Return view
     End Function
 
 End Module

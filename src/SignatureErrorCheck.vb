@@ -36,8 +36,8 @@ Public Class SignatureErrorCheck
             blnHardwareDisconnected = True
         End Try
 
-        _blnHardwareConnected = blnHardwareDisconnected
-        Return blnHardwareDisconnected
+        _blnHardwareConnected = Not blnHardwareDisconnected
+        Return _blnHardwareConnected
     End Function
     Public Sub InitializeTablet()
         ' Note - tablet MUST be set BEFORE LCDSetWindow
