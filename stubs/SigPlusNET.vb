@@ -74,11 +74,7 @@ Namespace Topaz
         End Sub
 
         Public Function NumberOfTabletPoints() As Integer
-            Dim count As Integer = 0
-            For Each stroke As List(Of Point) In _strokes
-                count += stroke.Count
-            Next
-            Return count
+            Return _strokes.Sum(Function(stroke) stroke.Count)
         End Function
 
         Public Sub KeyPadAddHotSpot(key As Integer, coordinates As Integer, x As Integer, y As Integer, width As Integer, height As Integer)
@@ -95,11 +91,7 @@ Namespace Topaz
         Public Function KeyPadQueryHotSpot(key As Integer) As Integer
             Dim area As Rectangle
             If Not _hotSpots.TryGetValue(key, area) Then Return 0
-            Dim count As Integer = 0
-            For Each stroke As List(Of Point) In _strokes
-                count += stroke.FindAll(Function(p) area.Contains(p)).Count
-            Next
-            Return count
+            Return _strokes.Sum(Function(stroke) stroke.FindAll(Function(p) area.Contains(p)).Count)
         End Function
 
         ''' <summary>The ink points as text: "x,y" pairs, a space between points and ";" between strokes.</summary>

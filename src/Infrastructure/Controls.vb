@@ -21,8 +21,8 @@ Namespace Global.TALMEBEX.Infrastructure.Control
         Public Property MyList As IList
 
         ''' <summary>
-        ''' Shows the list after a blank first entry (an item whose DisplayMember is empty), so that index 0 means nothing chosen, bound
-        ''' through the DisplayMember and ValueMember already set.
+        ''' Shows the list after a blank first entry (an item whose DisplayMember is empty), so that
+        ''' index 0 means nothing chosen, bound through the DisplayMember and ValueMember already set.
         ''' </summary>
         Public Property MyActiveList As IList
             Get
