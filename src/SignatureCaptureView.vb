@@ -113,7 +113,8 @@ Public Class SignatureCaptureView
                 cboReason.Enabled = False
             Else
                 ' For an embedded control, CheckForErrors has already copied the error text into
-                ' the pad text. That case comes here, so the pad is still activated.
+                ' the pad text and formatted it for the pad. That case comes here, so the pad is
+                ' still activated.
                 If Me.tpzSigPlusNet IsNot Nothing Then
                     If CheckHardware2() Then  ' check hardware connected 
                         ' The required fields are set before the pad is activated, so the status
@@ -196,7 +197,9 @@ Public Class SignatureCaptureView
         End If
 
         'Get the text which has to be displayed on the signature pad along with the session data
-        _UserText = FormattedTextDisplay(_signatureRequest.SignaturePadText, lblPrompt.CreateGraphics())
+        Using g As Graphics = lblPrompt.CreateGraphics()
+            _UserText = FormattedTextDisplay(_signatureRequest.SignaturePadText, g)
+        End Using
 
         ' The on-screen prompt is limited to 500 characters, the same limit SaveCapturedSignature
         ' applies to the returned text.
@@ -228,8 +231,9 @@ Public Class SignatureCaptureView
         _bitMapFile = My.Resources.SignatureImage
     End Sub
     Private Sub SignatureCaptureView_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing is allowed only when the last validation or SetRequiredFields left CanClose
-        ' True. The pad is cleared before its control is disposed.
+        ' Closing is allowed only when CanClose is True: left so by the last validation or
+        ' SetRequiredFields, or set by btnClose_Click's error-text path. The pad is cleared before
+        ' its control is disposed.
         If _presenter.MyWorkspace.CanClose = True Then
             If Me.tpzSigPlusNet IsNot Nothing Then
                 ClearSignaturePad()
@@ -309,6 +313,7 @@ Public Class SignatureCaptureView
                     tpzSigPlusNet = Nothing
                     GC.Collect()
                 End If
+                _presenter.MyWorkspace.CanClose = True
                 Me.Close()
             End If
             errMsg = GetErrorMessageString("NoText")
@@ -321,6 +326,7 @@ Public Class SignatureCaptureView
                     tpzSigPlusNet = Nothing
                     GC.Collect()
                 End If
+                _presenter.MyWorkspace.CanClose = True
                 Me.Close()
             End If
         End If
@@ -718,7 +724,7 @@ Public Class SignatureCaptureView
             End If
 
             ' lineCount goes up on every overflow, even past four. Only the first four overflows
-            ' emit a line, cut at the last space seen.
+            ' emit a line, cut at the last space seen, or at this character when the line has none.
             If stringWidth > displayAreaWidth Then
                 lineCount += 1
                 If lineCount <= dispMaxLineCount Then
@@ -728,6 +734,7 @@ Public Class SignatureCaptureView
                     Else
                         formattedText.Append(Environment.NewLine)
                     End If
+                    If crlfStart <= start Then crlfStart = ix
                     formattedText.Append(testdisplayText.Substring(start, crlfStart - start).Trim)
                     'Set the start to the beginning of the next line
                     start = crlfStart
@@ -853,6 +860,7 @@ Public Class SignatureCaptureView
             If signatureRequest.IsEmbeddedControl Then
                 ' only allow empty text with embedded control 
                 signatureRequest.SignaturePadText = _errorText
+                _UserText = FormattedTextDisplay(_errorText, Nothing)
             End If
 
         End If

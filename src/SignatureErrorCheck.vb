@@ -23,9 +23,10 @@ Public Class SignatureErrorCheck
         ' Set font for the display
         Try
 
-            Dim font As New Font("Verdana", 9.75F, FontStyle.Regular, GraphicsUnit.Point)
-            '(page, row, col, mode, font, data)
-            sigPlusPad.LCDWriteString(0, 2, 5, 0, font, FormattedTextDisplay("TEST"))
+            Using font As New Font("Verdana", 9.75F, FontStyle.Regular, GraphicsUnit.Point)
+                '(page, row, col, mode, font, data)
+                sigPlusPad.LCDWriteString(0, 2, 5, 0, font, FormattedTextDisplay("TEST"))
+            End Using
 
             ' Default state - lcd is off, capture mode is off
 
@@ -61,11 +62,9 @@ Public Class SignatureErrorCheck
         Dim lineCount As Integer = 0
         Dim words As Integer = 0
 
-        ' Planned line count, e.g. 100 characters gives Ceiling(100 / 45) = 3; an empty string
-        ' gives 0 and returns an empty string, and Nothing throws here.
-        Dim iTotalLines As Integer = CType(Math.Ceiling(testdisplayText.Length / 45), Integer)
-
-        For lineCount = 1 To iTotalLines
+        ' One line per pass until the text is used up; an empty string returns an empty string,
+        ' and Nothing throws here.
+        Do While testdisplayText.Length > 0
 
             If testdisplayText.Length > 45 Then
                 '======= If the next word is a space, then hack off the line at 45 characters ============
@@ -94,8 +93,9 @@ Public Class SignatureErrorCheck
             Else
                 ' End of string
                 formattedText = formattedText & testdisplayText.Substring(0, testdisplayText.Length) & Environment.NewLine
+                testdisplayText = String.Empty
             End If
-        Next
+        Loop
 
         Return formattedText
 

@@ -238,6 +238,7 @@ Public Class SignatureErrorCheckTests
     <InlineData("Sign below so that we may release the records to the clinic today.", "Sign below so that we may release the records|| to the clinic today.||")>
     <InlineData("I agree that my health records may be released to the clinic named below.", "I agree that my health records may be|| released to the clinic named below.||")>
     <InlineData("Abcdefghijklmnopqrstuvwxyzabcdefghijklmnopqrstuvwxyzabcd efg", "Abcdefghijklmnopqrstuvwxyzabc||defghijklmnopqrstuvwxyzabcd efg||")>
+    <InlineData("Please sign here so that the clinic may release your health records to the named doctor.", "Please sign here so that the clinic may|| release your health records to the named|| doctor.||")>
     Public Sub FormattedTextDisplayWrapsAt45Columns(text As String, expected As String)
         Assert.Equal(expected.Replace("||", Environment.NewLine), New SignatureErrorCheck().FormattedTextDisplay(text))
     End Sub
