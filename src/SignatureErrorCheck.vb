@@ -59,7 +59,6 @@ Public Class SignatureErrorCheck
     End Sub
     Public Function FormattedTextDisplay(ByVal testdisplayText As String) As String
         Dim formattedText As String = String.Empty
-        Dim lineCount As Integer = 0
         Dim words As Integer = 0
 
         ' One line per pass until the text is used up; an empty string returns an empty string,

@@ -46,18 +46,16 @@ Namespace Global.TALMEBEX.Infrastructure.Control
 
     End Class
 
-    ''' <summary>Extends the controls of a form: which may never be resized, which labels mark a required field.</summary>
+    ''' <summary>Extends the controls of a form: which labels mark a required field.</summary>
     Public Class WICExtender
         Inherits System.ComponentModel.Component
-
-        Private ReadOnly _neverResize As New Dictionary(Of System.Windows.Forms.Control, Boolean)
 
         Public Sub New(container As System.ComponentModel.IContainer)
             container.Add(Me)
         End Sub
 
+        ''' <summary>The extender resizes no control, so there is nothing to keep from resizing.</summary>
         Public Sub SetNeverResize(control As System.Windows.Forms.Control, neverResize As Boolean)
-            _neverResize(control) = neverResize
         End Sub
 
         ''' <summary>Shows the label of a required field in bold.</summary>
