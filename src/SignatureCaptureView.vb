@@ -610,13 +610,13 @@ Public Class SignatureCaptureView
         'If we found any error, return false else true
         Dim signatureCaptureOK As Boolean = True
         If cancelled Then
-            If Not CBool(chkNoSignature.Checked.ToString) Then                     'CCN is not checked 
+            If Not chkNoSignature.Checked Then                     'CCN is not checked 
                 'Set Base Status Text
                 lblBaseStatus.Text = ReplaceErrorString("CheckBox", "No Signature Available ")
                 ' Append the line that it is cancelled
                 lblBaseStatus.Text = "Signature Capture was cancelled.  " & lblBaseStatus.Text
                 signatureCaptureOK = False
-            ElseIf String.IsNullOrEmpty(cboReason.Text.ToString) Then   'No reason is checked 
+            ElseIf String.IsNullOrEmpty(cboReason.Text) Then   'No reason is checked 
                 'Set Base Status Text
                 lblBaseStatus.Text = ReplaceErrorString("RequiredField", "Reason ")
                 ' Append the line that it is cancelled
@@ -624,7 +624,7 @@ Public Class SignatureCaptureView
                 signatureCaptureOK = False
             End If
         ElseIf Not strImage Is Nothing Then
-            If String.IsNullOrEmpty(cboPersonType.Text.ToString) Then
+            If String.IsNullOrEmpty(cboPersonType.Text) Then
                 'Set Base Status Text
                 lblBaseStatus.Text = ReplaceErrorString("RequiredField", "Person Type ")
                 signatureCaptureOK = False
@@ -647,11 +647,11 @@ Public Class SignatureCaptureView
             ' connected. That case returns False, and btnClose_Click then closes through its own
             ' error-text path.
             If (noHardware = False OrElse _blnHardwareConnected = False) Then
-                If Not CBool(chkNoSignature.Checked.ToString) Then                     'CCN is not checked 
+                If Not chkNoSignature.Checked Then                     'CCN is not checked 
                     'Set Base Status Text
                     lblBaseStatus.Text = ReplaceErrorString("CheckBox", "No Signature Available ")
                     signatureCaptureOK = False
-                ElseIf String.IsNullOrEmpty(cboReason.Text.ToString) Then   'No reason is checked 
+                ElseIf String.IsNullOrEmpty(cboReason.Text) Then   'No reason is checked 
                     'Set Base Status Text
                     lblBaseStatus.Text = ReplaceErrorString("RequiredField", "Reason ")
                     signatureCaptureOK = False
@@ -779,11 +779,8 @@ Public Class SignatureCaptureView
     Public Sub BindPictureBox()
         ' Load the image into the picture box
         picSignature.SizeMode = PictureBoxSizeMode.CenterImage
-        Dim tmp As Drawing.Image = strImage
-
-
         picSignature.BackColor = Drawing.Color.White
-        picSignature.Image = tmp
+        picSignature.Image = strImage
         picSignature.Visible = True
         picSignature.BringToFront()
     End Sub
@@ -794,13 +791,11 @@ Public Class SignatureCaptureView
     End Function
     'To convert Image to Byte array
     Private Shared Function ConvertImageToByteArray(ByVal imageToConvert As System.Drawing.Image, ByVal formatOfImage As System.Drawing.Imaging.ImageFormat) As Byte()
-        Dim ByteArray As Byte()
         ' The image is encoded in the given format into memory and returned as bytes.
         Using ms As New MemoryStream()
             imageToConvert.Save(ms, formatOfImage)
-            ByteArray = ms.ToArray()
+            Return ms.ToArray()
         End Using
-        Return ByteArray
     End Function
 
     Private Sub DisplayError(ByVal Failure As String)
@@ -1013,9 +1008,9 @@ Public Class SignatureCaptureView
 
         lblBaseStatus.Text = _errorText
 
-        _presenter.MyWorkspace.CanClose = CBool(_errorText.Length = 0)
+        _presenter.MyWorkspace.CanClose = (_errorText.Length = 0)
 
-        btnClose.Enabled = CBool(_errorText.Length = 0)
+        btnClose.Enabled = (_errorText.Length = 0)
     End Sub
 #End Region
 End Class

@@ -4,7 +4,7 @@ Imports TALMEBEX.SignatureCaptureController.Interface.BusinessEntities
 
 Public Class SignatureErrorCheck
     Dim sigPlusPad As New SigPlusNET()
-    Dim strSig As [String]
+    Dim strSig As String
     Dim strImage As Image
     Dim imgNull As Image
     Private _signatureRequest As SignatureRequest
@@ -50,8 +50,8 @@ Public Class SignatureErrorCheck
         sigPlusPad.SetTabletLogicalYSize(1700)
 
         ' show lcd
-        sigPlusPad.[LCDSetWindow](0, 0, 1, 1)
-        sigPlusPad.SetSigWindow(0S, 0S, 0S, 1S, 1S)
+        sigPlusPad.LCDSetWindow(0, 0, 1, 1)
+        sigPlusPad.SetSigWindow(0, 0, 0, 1, 1)
         sigPlusPad.LCDRefresh(0, 0, 0, 240, 128)
         sigPlusPad.SetLCDCaptureMode(2)
         sigPlusPad.SetTabletState(1)
@@ -91,7 +91,7 @@ Public Class SignatureErrorCheck
 
             Else
                 ' End of string
-                formattedText = formattedText & testdisplayText.Substring(0, testdisplayText.Length) & Environment.NewLine
+                formattedText = formattedText & testdisplayText & Environment.NewLine
                 testdisplayText = String.Empty
             End If
         Loop
