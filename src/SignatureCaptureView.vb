@@ -9,7 +9,7 @@ Public Class SignatureCaptureView
 #Region "Instance Variables"
     Private _presenter As SignatureCaptureViewPresenter = Nothing
     Private strSig As String
-    Private strImage As System.Drawing.Image
+    Private sigImage As System.Drawing.Image
 
     Private imgNull As Drawing.Image
 
@@ -116,12 +116,12 @@ Public Class SignatureCaptureView
                 ' the pad text and formatted it for the pad. That case comes here, so the pad is
                 ' still activated.
                 If Me.tpzSigPlusNet IsNot Nothing Then
-                    If CheckHardware2() Then  ' check hardware connected 
+                    If CheckHardware() Then  ' check hardware connected 
                         ' The required fields are set before the pad is activated, so the status
                         ' bar and Close button reflect the initial state.
                         SetRequiredFields()   'First set the required fields then go activate the tablet and get the data
                         Application.DoEvents()
-                        ActivateSignaturePad2(_UserText)   ' Enable capture if hardware ok    
+                        ActivateSignaturePad(_UserText)   ' Enable capture if hardware ok    
                     End If
                 End If
             End If
@@ -226,7 +226,7 @@ Public Class SignatureCaptureView
             End If
         End If
 
-        ' ActivateSignaturePad2 sends this bitmap to the pad, so it must be set before the pad is
+        ' ActivateSignaturePad sends this bitmap to the pad, so it must be set before the pad is
         ' activated.
         _bitMapFile = My.Resources.SignatureImage
     End Sub
@@ -254,7 +254,7 @@ Public Class SignatureCaptureView
 
     Private Sub btnRepeatCapture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRepeatCapture.Click
         ' Recapture the signature
-        strImage = Nothing
+        sigImage = Nothing
         lblBaseStatus.Text = String.Empty
         chkNoSignature.Enabled = True
         chkNoSignature.Checked = False
@@ -276,9 +276,9 @@ Public Class SignatureCaptureView
 
         ' Repeats the OnShown sequence: the hardware check, then required fields, then pad
         ' activation.
-        If CheckHardware2() Then
+        If CheckHardware() Then
             SetRequiredFields()
-            ActivateSignaturePad2(_UserText)  ' Enable capture if hardware ok    
+            ActivateSignaturePad(_UserText)  ' Enable capture if hardware ok    
         End If
 
     End Sub
@@ -385,7 +385,7 @@ Public Class SignatureCaptureView
             _presenter.UnlockTheMouse()
         End Try
     End Sub
-    Private Function CheckHardware2() As Boolean
+    Private Function CheckHardware() As Boolean
         Dim tabletConnected As Boolean
 
         Try
@@ -424,10 +424,10 @@ Public Class SignatureCaptureView
             ' The captured image is 350 by 250 pixels with a pen width of 10.
             tpzSigPlusNet.SetImageXSize(350)
             tpzSigPlusNet.SetImageYSize(250)
-            strImage = tpzSigPlusNet.GetSigImage()
+            sigImage = tpzSigPlusNet.GetSigImage()
             ' Blocks the UI thread for four seconds before the result is checked.
             System.Threading.Thread.Sleep(4000)
-            If strImage IsNot Nothing Then
+            If sigImage IsNot Nothing Then
                 chkNoSignature.Enabled = False
                 cboPersonType.Enabled = True
                 chkNoSignature.Checked = False
@@ -480,7 +480,7 @@ Public Class SignatureCaptureView
                 .LCDRefresh(2, 0, 0, 240, 128)
                 .SetLCDCaptureMode(2) 'SetLCDCaptureMode(MODE_HOTSPOT)=2
                 .SetTabletState(1) 'SetTabletState(SIGP_PEN)=1
-                ActivateSignaturePad2(_UserText)
+                ActivateSignaturePad(_UserText)
             End With
 
         Catch ex As Exception
@@ -501,7 +501,7 @@ Public Class SignatureCaptureView
         Return TabletConn
     End Function
 
-    Private Function ActivateSignaturePad2(ByVal displayText As String) As Boolean
+    Private Function ActivateSignaturePad(ByVal displayText As String) As Boolean
 
         Try
 
@@ -524,7 +524,7 @@ Public Class SignatureCaptureView
                 .ClearTablet()
                 .KeyPadClearHotSpotList()
                 ' Hotspot 0 covers the "Cancel" label and hotspot 1 covers the "OK" label written
-                ' below. SigPlusNET1_PenUp treats them as Cancel and OK.
+                ' below. tpzSigPlusNet_PenUp treats them as Cancel and OK.
                 .KeyPadAddHotSpot(0, 1, 60, 110, 60, 15)
                 .KeyPadAddHotSpot(1, 1, 140, 110, 40, 15)
 
@@ -551,14 +551,14 @@ Public Class SignatureCaptureView
 
     End Function
 
-    Private Sub SigPlusNET1_PenDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tpzSigPlusNet.PenDown
+    Private Sub tpzSigPlusNet_PenDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tpzSigPlusNet.PenDown
 
     End Sub
 
-    Private Sub SigPlusNET1_PenUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tpzSigPlusNet.PenUp
+    Private Sub tpzSigPlusNet_PenUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tpzSigPlusNet.PenUp
         Try
             If Not tpzSigPlusNet Is Nothing Then
-                ' Hotspot 0 is Cancel and hotspot 1 is OK, matching ActivateSignaturePad2.
+                ' Hotspot 0 is Cancel and hotspot 1 is OK, matching ActivateSignaturePad.
                 If tpzSigPlusNet.KeyPadQueryHotSpot(0) > 0 Then
                     LCDCancelButtonClick()
                 End If
@@ -623,7 +623,7 @@ Public Class SignatureCaptureView
                 lblBaseStatus.Text = "Signature Capture was cancelled.  " & lblBaseStatus.Text
                 signatureCaptureOK = False
             End If
-        ElseIf Not strImage Is Nothing Then
+        ElseIf Not sigImage Is Nothing Then
             If String.IsNullOrEmpty(cboPersonType.Text) Then
                 'Set Base Status Text
                 lblBaseStatus.Text = ReplaceErrorString("RequiredField", "Person Type ")
@@ -634,7 +634,7 @@ Public Class SignatureCaptureView
             ' this time screen 
             Dim noHardware As Boolean = False
             ' A status showing the hardware error or the no-text error counts as "no hardware".
-            ' Either text can only have been placed there by CheckHardware2, CheckForErrors or
+            ' Either text can only have been placed there by CheckHardware, CheckForErrors or
             ' SetRequiredFields.
             If String.Equals(lblBaseStatus.Text, GetErrorMessageString("Hardware")) Then
                 noHardware = True
@@ -669,7 +669,7 @@ Public Class SignatureCaptureView
         Return signatureCaptureOK
     End Function
     Public Sub ValidateSignature()
-        If Not strImage Is Nothing Then
+        If Not sigImage Is Nothing Then
             SaveCapturedSignature(True)
         Else
             SaveCapturedSignature(False)
@@ -680,7 +680,7 @@ Public Class SignatureCaptureView
     ''' units, after cutting it to _MaxDisplayLength characters. Sets _UserTextTruncated when it
     ''' cuts anything, and BindData reads that flag right after.
     ''' </summary>
-    Public Function FormattedTextDisplay(ByVal testdisplayText As String, ByVal g As Graphics) As String
+    Public Function FormattedTextDisplay(ByVal displayText As String, ByVal g As Graphics) As String
         Dim displayAreaWidth As Integer = 235 ' Display area
         Dim dispMaxLineCount As Integer = 4
         Dim start As Integer
@@ -692,17 +692,17 @@ Public Class SignatureCaptureView
         Dim displayFont As New Font("Arial", 8, FontStyle.Regular)
 
         'Strip CRLF out of the text
-        testdisplayText = testdisplayText.Replace(Environment.NewLine, " ")
+        displayText = displayText.Replace(Environment.NewLine, " ")
 
         'Truncate text by the max display length if necessary
-        If testdisplayText.Length > _MaxDisplayLength Then
-            testdisplayText = testdisplayText.Substring(0, _MaxDisplayLength)
+        If displayText.Length > _MaxDisplayLength Then
+            displayText = displayText.Substring(0, _MaxDisplayLength)
             _UserTextTruncated = True
         End If
         'loop through until you cross the display area
-        For ix As Integer = 0 To testdisplayText.Length - 1
+        For ix As Integer = 0 To displayText.Length - 1
             'Get the next character from the string
-            thisChar = testdisplayText.Substring(ix, 1)
+            thisChar = displayText.Substring(ix, 1)
 
             'Get the accumulated width of the line
             'as if you added the character to display
@@ -715,12 +715,12 @@ Public Class SignatureCaptureView
                 ' characters give 240, which passes 235, so a line holds at most 29 characters
                 ' under the estimate.
                 stringWidth = tpzSigPlusNet.LCDStringWidth(displayFont, _
-                                         testdisplayText.Substring(start, ix - start + 1))
+                                         displayText.Substring(start, ix - start + 1))
             Else
                 'Hack to calculate form the text size
                 'Since we don't always have hardware capabilities ,the signature pad's string width method
                 'can not be called in View so, I have calculated string width in diffrent way
-                stringWidth = CInt(displayFont.SizeInPoints * testdisplayText.Substring(start, ix - start + 1).Length)
+                stringWidth = CInt(displayFont.SizeInPoints * displayText.Substring(start, ix - start + 1).Length)
             End If
 
             ' lineCount goes up on every overflow, even past four. Only the first four overflows
@@ -735,7 +735,7 @@ Public Class SignatureCaptureView
                         formattedText.Append(Environment.NewLine)
                     End If
                     If crlfStart <= start Then crlfStart = ix
-                    formattedText.Append(testdisplayText.Substring(start, crlfStart - start).Trim)
+                    formattedText.Append(displayText.Substring(start, crlfStart - start).Trim)
                     'Set the start to the beginning of the next line
                     start = crlfStart
                 End If
@@ -750,13 +750,13 @@ Public Class SignatureCaptureView
         ' The tail after the last break is appended only while fewer than four lines were emitted.
         ' Otherwise the tail is dropped and the text is marked truncated.
         If lineCount < dispMaxLineCount Then
-            If start < testdisplayText.Length Then
+            If start < displayText.Length Then
                 If formattedText Is Nothing Then
                     formattedText = New Text.StringBuilder
                 Else
                     formattedText.Append(Environment.NewLine)
                 End If
-                formattedText.Append(testdisplayText.Substring(start, testdisplayText.Length - start).Trim)
+                formattedText.Append(displayText.Substring(start, displayText.Length - start).Trim)
             End If
         Else
             _UserTextTruncated = True
@@ -780,14 +780,14 @@ Public Class SignatureCaptureView
         ' Load the image into the picture box
         picSignature.SizeMode = PictureBoxSizeMode.CenterImage
         picSignature.BackColor = Drawing.Color.White
-        picSignature.Image = strImage
+        picSignature.Image = sigImage
         picSignature.Visible = True
         picSignature.BringToFront()
     End Sub
     Public Function ReplaceErrorString(ByVal errorMsg As String, ByVal replaceText As String) As String
-        Dim _failureText As String = GetErrorMessageString(errorMsg)
+        Dim failureText As String = GetErrorMessageString(errorMsg)
         ' Fills the "{0}" placeholder in the message with the field name.
-        Return _failureText.Replace("{0}", replaceText)
+        Return failureText.Replace("{0}", replaceText)
     End Function
     'To convert Image to Byte array
     Private Shared Function ConvertImageToByteArray(ByVal imageToConvert As System.Drawing.Image, ByVal formatOfImage As System.Drawing.Imaging.ImageFormat) As Byte()
@@ -870,8 +870,8 @@ Public Class SignatureCaptureView
     Public Sub SaveCapturedSignature(ByVal isConnected As Boolean)
         _signatureResponse = New TALMEBEX.SignatureCaptureController.Interface.BusinessEntities.SignatureResponse
         If (isConnected = True) Then
-            If (strImage IsNot Nothing) Then
-                _signatureResponse.ImageCapture = ConvertImageToByteArray(strImage, System.Drawing.Imaging.ImageFormat.Jpeg)
+            If (sigImage IsNot Nothing) Then
+                _signatureResponse.ImageCapture = ConvertImageToByteArray(sigImage, System.Drawing.Imaging.ImageFormat.Jpeg)
                 _signatureResponse.ErrorMessage = String.Empty
 
                 ' Without signees, the person type combo holds strings. With signees, it holds
@@ -903,7 +903,7 @@ Public Class SignatureCaptureView
             End If
         Else
             _signatureResponse.ImageCapture = Nothing
-            If (strImage IsNot Nothing) Then
+            If (sigImage IsNot Nothing) Then
                 _signatureResponse.ErrorMessage = String.Empty
 
                 If _signatureRequest.Signees Is Nothing OrElse _signatureRequest.Signees.Count <= 0 Then
@@ -978,7 +978,7 @@ Public Class SignatureCaptureView
                             cboProofOfIdentity.Enabled = True
                             _errorText = ReplaceErrorString("RequiredField", "Proof of Identity ")
                         Else
-                            If strImage Is Nothing Then
+                            If sigImage Is Nothing Then
                                 ' Three spaces make the error text non-empty, so Close stays
                                 ' disabled and CanClose stays False until a signature image
                                 ' exists, while the status bar still looks blank.
@@ -993,7 +993,7 @@ Public Class SignatureCaptureView
                     Else
                         ' can be cases when required field empty but signature was captured
                         ' in that case need to show the picture not the requred field error message
-                        If strImage Is Nothing Then
+                        If sigImage Is Nothing Then
                             _errorText = "   "
                         End If
 

@@ -5,7 +5,7 @@ Imports TALMEBEX.SignatureCaptureController.Interface.BusinessEntities
 Public Class SignatureErrorCheck
     Dim sigPlusPad As New SigPlusNET()
     Dim strSig As String
-    Dim strImage As Image
+    Dim sigImage As Image
     Dim imgNull As Image
     Private _signatureRequest As SignatureRequest
     Private _signatureResponse As SignatureResponse
@@ -57,42 +57,42 @@ Public Class SignatureErrorCheck
         sigPlusPad.SetTabletState(1)
         sigPlusPad.ClearTablet()
     End Sub
-    Public Function FormattedTextDisplay(ByVal testdisplayText As String) As String
+    Public Function FormattedTextDisplay(ByVal displayText As String) As String
         Dim formattedText As String = String.Empty
-        Dim words As Integer = 0
+        Dim charsBack As Integer = 0
 
         ' One line per pass until the text is used up; an empty string returns an empty string,
         ' and Nothing throws here.
-        Do While testdisplayText.Length > 0
+        Do While displayText.Length > 0
 
-            If testdisplayText.Length > 45 Then
+            If displayText.Length > 45 Then
                 '======= If the next word is a space, then hack off the line at 45 characters ============
-                If Char.IsWhiteSpace(testdisplayText(45)) Then
+                If Char.IsWhiteSpace(displayText(45)) Then
                     ' create a new line with all text up to and including the current word 
-                    formattedText = formattedText & testdisplayText.Substring(0, 45) & Environment.NewLine
+                    formattedText = formattedText & displayText.Substring(0, 45) & Environment.NewLine
                     ' The remainder starts with the whitespace found at index 45.
-                    testdisplayText = testdisplayText.Substring(45, testdisplayText.Length - 45)
+                    displayText = displayText.Substring(45, displayText.Length - 45)
                 Else
                     '======= Otherwise,hack off the line at the next space, within 15 characters ===============
-                    words = 1
+                    charsBack = 1
                     ' Walks back from index 44 to index 30 looking for whitespace, e.g. a space at
-                    ' index 40 gives words = 5 and a 40-character line.
-                    Do While Not Char.IsWhiteSpace(testdisplayText(45 - words))
-                        words = words + 1
-                        If words > 15 Then
-                            ' With no space in range, words ends at 16 and the line is cut at 29
+                    ' index 40 gives charsBack = 5 and a 40-character line.
+                    Do While Not Char.IsWhiteSpace(displayText(45 - charsBack))
+                        charsBack = charsBack + 1
+                        If charsBack > 15 Then
+                            ' With no space in range, charsBack ends at 16 and the line is cut at 29
                             ' characters, mid-word.
                             Exit Do
                         End If
                     Loop
-                    formattedText = formattedText & testdisplayText.Substring(0, 45 - words) & Environment.NewLine
-                    testdisplayText = testdisplayText.Substring(45 - words, testdisplayText.Length - 45 + words)
+                    formattedText = formattedText & displayText.Substring(0, 45 - charsBack) & Environment.NewLine
+                    displayText = displayText.Substring(45 - charsBack, displayText.Length - 45 + charsBack)
                 End If
 
             Else
                 ' End of string
-                formattedText = formattedText & testdisplayText & Environment.NewLine
-                testdisplayText = String.Empty
+                formattedText = formattedText & displayText & Environment.NewLine
+                displayText = String.Empty
             End If
         Loop
 
