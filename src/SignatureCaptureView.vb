@@ -501,7 +501,7 @@ Public Class SignatureCaptureView
         Return TabletConn
     End Function
 
-    Private Function ActivateSignaturePad(ByVal displayText As String) As Boolean
+    Private Sub ActivateSignaturePad(ByVal displayText As String)
 
         Try
 
@@ -548,8 +548,7 @@ Public Class SignatureCaptureView
             DisplayError("Exception")
         End Try
 
-
-    End Function
+    End Sub
 
     Private Sub tpzSigPlusNet_PenDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tpzSigPlusNet.PenDown
 

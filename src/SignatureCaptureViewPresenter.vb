@@ -9,7 +9,7 @@ Imports TALMEBEX.SignaturePadPromptController.Interface.Services
 Imports TALMEBEX.SignaturePadPromptController.Interface
 Imports TALMEBEX.SignaturePadPromptController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
-Imports Infrastructure.Control
+Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.Infrastructure.Library.UI
 Imports Microsoft.Practices.CompositeUI
